@@ -1,0 +1,1 @@
+<%@ Application Inherits="selectNameData_Attri.Global" %>
