@@ -149,11 +149,10 @@ Public Class WebForm1
         Dim lb As LinkButton = CType(sender, LinkButton)
         Dim selectAuthor As String = lb.Text
         ViewState("selectAuthor") = selectAuthor
-        Dim selectAu As String = CStr(ViewState("selectAuthor"))
         DataShow()
         ' DataShow has just stored the match count.
         Dim dataCount As Integer = CInt(ViewState("dataCount"))
-        Label1.Text = selectAu + "さんのデータは" + dataCount.ToString() + "件です"
+        Label1.Text = selectAuthor + "さんのデータは" + dataCount.ToString() + "件です"
     End Sub
     Private Sub DataGrid2_ItemDataBound(ByVal sender As Object, ByVal e As System.Web.UI.WebControls.DataGridItemEventArgs) Handles DataGrid2.ItemDataBound
         '全ページの数を表示する。

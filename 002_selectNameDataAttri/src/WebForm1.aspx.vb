@@ -170,13 +170,11 @@ Public Class WebForm1
 
         ViewState("selectAuthor") = selectAuthor
 
-        Dim author As String = CType(ViewState("selectAuthor"), String)
-
         DataShow()
 
         count = CInt(ViewState("dataCount"))
 
-        Label1.Text = author & "さんのデータは" & String.Format("{0:n0}件です", count)
+        Label1.Text = selectAuthor & "さんのデータは" & String.Format("{0:n0}件です", count)
 
 
     End Sub
