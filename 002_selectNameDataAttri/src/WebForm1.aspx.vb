@@ -160,13 +160,13 @@ Public Class WebForm1
 
     Sub AuthorSelectGo(ByVal sender As Object, ByVal e As EventArgs)
         Dim selectAuthor As String
-        Dim tagName As System.Web.UI.WebControls.LinkButton
+        Dim lb As System.Web.UI.WebControls.LinkButton
         Dim count As Integer
 
         ' The sender must be a LinkButton whose text is the author name; any other sender throws
         ' on the cast.
-        tagName = CType(sender, System.Web.UI.WebControls.LinkButton)
-        selectAuthor = tagName.Text
+        lb = CType(sender, System.Web.UI.WebControls.LinkButton)
+        selectAuthor = lb.Text
 
         ViewState("selectAuthor") = selectAuthor
 
